@@ -1,0 +1,73 @@
+Public Module mdlVerbentrainerDLL
+    Public Einstellungen As clsEinstellungen
+    Public VerbentrainerIcon As Icon = My.Resources.Verbentrainer
+    Public DeutschÜbersetzung As String = My.Resources.German
+    Public EnglishÜbersetzung As String = My.Resources.English
+    Private ReadOnly VerbenPfad As String = System.IO.Path.Combine(Application.StartupPath, "Verben")
+    ''' <summary>
+    ''' Speicherungspfad is joined with &amp; and must end in a path separator. Existing .uvd files
+    ''' get merged and missing ones copied; the newest source write time is stored.
+    ''' </summary>
+    Public Sub VerbenDateinUpdaten(ByVal Speicherungspfad As String)
+        Dim Datum As New Date(0), Verbdatei As Hauptverben.clsVerbenDatei
+        If IO.Directory.Exists(VerbenPfad) Then
+            For Each Verben As String In IO.Directory.GetFiles(VerbenPfad, "*.uvd")
+                If IO.File.Exists(Speicherungspfad & IO.Path.GetFileName(Verben)) Then
+                    Verbdatei = New Hauptverben.clsVerbenDatei(Speicherungspfad)
+                    Verbdatei.Öffnen(IO.Path.GetFileNameWithoutExtension(Verben))
+                    If Verbdatei.NeueDateiHinzufügen(IO.Path.Combine(VerbenPfad, IO.Path.GetFileName(Verben))) Then
+                        ' Only a successful merge counts toward the stored date.
+                        Datum = New Date(Math.Max(IO.File.GetLastWriteTime(Verben).Ticks, Datum.Ticks))
+                    End If
+                Else
+                    IO.File.Copy(Verben, Speicherungspfad & IO.Path.GetFileName(Verben))
+                    With IO.File.GetLastWriteTime(Verben)
+                        Datum = New Date(Math.Max(.Ticks, Datum.Ticks))
+                    End With
+                End If
+            Next
+        End If
+        ' Zero ticks means nothing was copied or merged, so the settings are not saved.
+        If Datum.Ticks > 0 Then
+            Einstellungen.LetztesVerbendateiUpdate = Datum
+            Einstellungen.Speichern()
+        End If
+    End Sub
+    ''' <summary>
+    ''' Trims, then collapses each run of spaces to one; tabs stay. Example: "  a   b " gives "a b".
+    ''' </summary>
+    Public Function NurEinLeer(ByVal Text As String) As String
+        Dim Anz As Integer
+        Text = Text.Trim
+        Anz = Text.IndexOf(" "c)
+        Do Until Anz = -1
+            Dim Leerzeichen As Integer = 1
+            For i As Integer = Anz + 1 To Text.Length
+                If Text.Substring(i, 1) <> " " Then Exit For
+                Leerzeichen += 1
+            Next
+            If Anz + Leerzeichen + 1 > Text.Length Then
+                Text = Text.Substring(0, Anz + 1)
+            Else
+                Text = Text.Substring(0, Anz + 1) & Text.Substring(Anz + Leerzeichen)
+            End If
+
+            Anz = Text.IndexOf(" "c, Anz + 1)
+        Loop
+        Return Text
+    End Function
+    ''' <summary>
+    ''' Copies every file, not only .uvd, and never overwrites existing ones.
+    ''' </summary>
+    Public Sub StandardOrdner(ByVal Ordner As String)
+        IO.Directory.CreateDirectory(Ordner)
+        If IO.Directory.Exists(VerbenPfad) Then
+            For Each s As String In IO.Directory.GetFiles(VerbenPfad)
+                If IO.File.Exists(IO.Path.Combine(Ordner, IO.Path.GetFileName(s))) = False Then
+                    IO.File.Copy(s, IO.Path.Combine(Ordner, IO.Path.GetFileName(s)))
+                End If
+            Next
+        End If
+    End Sub
+
+End Module
