@@ -166,6 +166,79 @@ Partial Public Class uscVerbKonjugation
         ZeigeTextFelder()
     End Sub
 
+    ''' <summary>
+    ''' (Re)builds the fields for Sprachart: a label and a box per infinitive, then for each tense
+    ''' one box per person and a check box, on a tab page of its own when the tense has more than
+    ''' one person, else in a row of tlpEinzelneZeit.
+    ''' </summary>
+    Private Sub ZeigeTextFelder()
+        tlpInfinitive.Controls.Clear()
+        tlpEinzelneZeit.Controls.Clear()
+        tbcZeiten.TabPages.Clear()
+        tlpInfinitive.ColumnCount = 2
+        ReDim txtInfinitive(Sprachart.Infinitive.Count - 1)
+        For i As Integer = 0 To Sprachart.Infinitive.Count - 1
+            tlpInfinitive.Controls.Add(NeuesLabel(Übersetzen.Übersetze(Sprachart.Infinitive(i))), 0, i)
+            txtInfinitive(i) = NeueTextBox("I|" & i)
+            tlpInfinitive.Controls.Add(txtInfinitive(i), 1, i)
+        Next
+        ReDim txtZeiten(Sprachart.Zeiten.Count - 1)
+        Dim Zeilen As Integer = 0
+        For t As Integer = 0 To Sprachart.Zeiten.Count - 1
+            Dim Zeit As clsZeit = Sprachart.Zeiten(t)
+            txtZeiten(t) = New clstxtZeiten
+            With txtZeiten(t)
+                ReDim .txtPersonen(Zeit.AnzahlPersonen - 1)
+                For p As Integer = 0 To Zeit.AnzahlPersonen - 1
+                    .txtPersonen(p) = NeueTextBox("Z|" & t & "|" & p)
+                Next
+                .chkUnregelmäßig = New CheckBox With {.Tag = t, .AutoSize = True, .Text = Übersetzen.Übersetze("Unregelmäßig")}
+                AddHandler .chkUnregelmäßig.CheckedChanged, AddressOf chkUnregelmäßigChange
+                If Zeit.AnzahlPersonen > 1 Then
+                    Dim Seite As New TabPage(Zeit.Name) With {.Tag = t}
+                    tbcZeiten.TabPages.Add(Seite)
+                    ' "leer" means the persons have no labels.
+                    Dim Namen() As String = If(Zeit.PersonenNamen = "leer", New String() {}, Zeit.PersonenNamen.Split("|"c))
+                    For p As Integer = 0 To Math.Min(Namen.Length, Zeit.AnzahlPersonen) - 1
+                        Dim Label As Label = NeuesLabel(Namen(p))
+                        Label.Location = New Point(3, 6 + p * 26)
+                        Seite.Controls.Add(Label)
+                        .LängsterLabel = Math.Max(.LängsterLabel, Label.PreferredWidth)
+                    Next
+                    ' The boxes start right of the widest label, so that they line up.
+                    For p As Integer = 0 To Zeit.AnzahlPersonen - 1
+                        .txtPersonen(p).Location = New Point(.LängsterLabel + 6, 3 + p * 26)
+                        .txtPersonen(p).Width = Seite.ClientSize.Width - .LängsterLabel - 9
+                        .txtPersonen(p).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+                        Seite.Controls.Add(.txtPersonen(p))
+                    Next
+                    .chkUnregelmäßig.Location = New Point(.LängsterLabel + 6, 3 + Zeit.AnzahlPersonen * 26)
+                    Seite.Controls.Add(.chkUnregelmäßig)
+                    Zeilen = Math.Max(Zeilen, Zeit.AnzahlPersonen + 1)
+                Else
+                    Dim Zeile As Integer = tlpEinzelneZeit.Controls.Count \ 3
+                    tlpEinzelneZeit.Controls.Add(NeuesLabel(Zeit.Name), 0, Zeile)
+                    tlpEinzelneZeit.Controls.Add(.txtPersonen(0), 1, Zeile)
+                    tlpEinzelneZeit.Controls.Add(.chkUnregelmäßig, 2, Zeile)
+                End If
+            End With
+        Next
+        tbcZeiten.Visible = tbcZeiten.TabCount > 0
+        tbcZeiten.Height = tbcZeiten.Height - tbcZeiten.DisplayRectangle.Height + Zeilen * 26 + 6
+    End Sub
+
+    Private Function NeueTextBox(ByVal Tag As String) As TextBox
+        Dim Box As New TextBox With {.Tag = Tag}
+        AddHandler Box.Validating, AddressOf TextBoxValidate
+        AddHandler Box.GotFocus, AddressOf Sonderzeichen.TextGotFocus
+        AddHandler Box.KeyDown, Sub(sender, e) Sonderzeichen.SonderzeichenEinfügen(e)
+        Return Box
+    End Function
+
+    Private Function NeuesLabel(ByVal Text As String) As Label
+        Return New Label With {.Text = Text, .AutoSize = True, .Margin = New Padding(3, 6, 3, 0)}
+    End Function
+
     Private Sub chkVerbUnregelmäßig_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkVerbUnregelmäßig.CheckedChanged
         If Me.ZeigeVerb = False AndAlso Me.Verb IsNot Nothing Then
             ' Suppresses chkUnregelmäßigChange for each tense box, which would otherwise reset the

@@ -167,6 +167,15 @@ Public Class clsVerb
     Public Key As Long
     Public ZuletztGelernt As Date
     Public ZeitenStatistik() As clsStatistik
+    ''' <summary>
+    ''' Slot 0 holds the infinitives and slot k + 1 tense k, so there are ZeitenCount + 1 entries.
+    ''' </summary>
+    Public Sub New(ByVal ZeitenCount As Integer)
+        ReDim ZeitenStatistik(ZeitenCount)
+        For i As Integer = 0 To ZeitenCount
+            ZeitenStatistik(i) = New clsStatistik
+        Next
+    End Sub
     Public Function GetÜbenRelevanz(ByVal Zeiten() As Integer, ByRef Zeit As Integer, ByVal NurUnregelmäßige As Boolean, ByRef Verb As Hauptverben.clsVerb, ByVal InfinitivImmer As Boolean) As Integer
         '<returns>Die Relevanz der Verbzeiten</returns>
         '<param name="Zeiten">Die Indexe der abzufragenden Zeiten</param>
