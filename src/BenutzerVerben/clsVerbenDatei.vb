@@ -20,7 +20,7 @@ Public Class clsVerbenDatei
     Public Sub New(ByVal Sprache As String, ByVal Benutzer As String, ByVal Speicherungspfad As String)
         Me.Sprache = Sprache
         Me.Benutzer = Benutzer
-        SpeicherungsPfad = Speicherungspfad
+        Me.SpeicherungsPfad = Speicherungspfad
         ' The master verbs and tense list must be loaded first. Öffnen names the file after
         ' SprachArt.SprachName and drops statistics for keys not in the master list.
         HauptVerben = New Hauptverben.clsVerbenDatei(Speicherungspfad)
@@ -80,7 +80,7 @@ Public Class clsVerbenDatei
                     ' ID 0 holds the infinitive statistics and ID k+1 those of tense k. IDs beyond
                     ' the current array are ignored, so a file written with more tenses still
                     ' loads.
-                    Zeit = Nodes(i).Attributes.Item("ID").InnerText
+                    Zeit = Nodes(i).Attributes("ID").InnerText
                     If Zeit <= Verb.ZeitenStatistik.GetUpperBound(0) Then
                         Verb.ZeitenStatistik(Zeit).Richtig = Nodes(i).Attributes("Richtig").InnerText
                         Verb.ZeitenStatistik(Zeit).Falsch = Nodes(i).Attributes("Falsch").InnerText
