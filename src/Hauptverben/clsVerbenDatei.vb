@@ -451,8 +451,8 @@ WeiterMitNaechstemVerb:
                     SprachArt.Zeiten.zZeit(1) = New clsZeit("participo", 1, "leer")
                     For i As Integer = 0 To Verben.Count - 1
                         ReDim Preserve Verben(i).Zeiten(SprachArt.Zeiten.Count - 1)
-                        Verben(i).Zeiten(4) = Verben(i).Zeiten(1)
-                        Verben(i).Zeiten(3) = Verben(i).Zeiten(2)
+                        Verben(i).Zeiten(4) = Verben(i).Zeiten(2)
+                        Verben(i).Zeiten(3) = Verben(i).Zeiten(1)
                         Verben(i).Zeiten(2) = Verben(i).Zeiten(0)
                         Verben(i).Zeiten(0) = New clsVerbZeit(1)
                         Verben(i).Zeiten(1) = New clsVerbZeit(1)
