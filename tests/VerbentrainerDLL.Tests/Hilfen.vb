@@ -1,6 +1,9 @@
 Imports System.IO.Compression
 Imports System.Xml
 
+' Mono's WinForms and its drawing library crash when tests build controls on several threads.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Module Hilfen
     ''' <summary>
     ''' A new empty folder, with the trailing separator that the library's paths expect.
