@@ -11,6 +11,15 @@ Public Class clsEinstellungen
     Public ÄnderungenSchicken As Boolean
     Private cmbBenutzer As ComboBox
 
+    ''' <summary>
+    ''' SpeicherungsOrdner must end in a path separator; cmbBenutzer lists the users whose names
+    ''' Speichern writes.
+    ''' </summary>
+    Public Sub New(ByVal SpeicherungsOrdner As String, ByVal cmbBenutzer As ComboBox)
+        Me.SpeicherungsOrdner = SpeicherungsOrdner
+        Me.cmbBenutzer = cmbBenutzer
+    End Sub
+
     Public Sub Speichern()
         Try
             Dim Datei As New IO.StreamWriter(SpeicherungsOrdner & "Sprachen.ein", False, System.Text.Encoding.UTF8)

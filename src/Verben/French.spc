@@ -1,0 +1,19 @@
+2
+French
+Sonderzeichen
+Zeichen, Kürzel, Taste
+é
+e
+1
+è
+r
+1
+ê
+z
+1
+à
+a
+1
+ç
+c
+1
