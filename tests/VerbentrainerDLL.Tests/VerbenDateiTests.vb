@@ -89,7 +89,7 @@ Public Class VerbenDateiTests
 
     <Fact>
     Public Sub NeueDateiHinzufügenÜbernimmtNeueUndSpäterGeänderteVerben()
-        mdlVerbentrainerDLL.Einstellungen = New clsEinstellungen()
+        mdlVerbentrainerDLL.Einstellungen = New clsEinstellungen(NeuerOrdner(), New ComboBox)
         Dim Benutzer As String = NeuerOrdner(), Neu As String = NeuerOrdner()
         NeueFranzösischeDatei(Benutzer)
         Dim Neue As clsVerbenDatei = Öffne(Benutzer, "French")
@@ -118,7 +118,7 @@ Public Class VerbenDateiTests
 
     <Fact>
     Public Sub ItalienischeDateiMitPartizipVerschiebtDieZeitenDerVerben()
-        mdlVerbentrainerDLL.Einstellungen = New clsEinstellungen()
+        mdlVerbentrainerDLL.Einstellungen = New clsEinstellungen(NeuerOrdner(), New ComboBox)
         Dim Benutzer As String = NeuerOrdner(), Neu As String = NeuerOrdner()
         Dim Alt As New clsVerbenDatei(Benutzer)
         Alt.Dateiname = Benutzer & "Italian.uvd"
