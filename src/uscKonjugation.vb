@@ -175,7 +175,9 @@ Partial Public Class uscVerbKonjugation
         tlpInfinitive.Controls.Clear()
         tlpEinzelneZeit.Controls.Clear()
         tbcZeiten.TabPages.Clear()
+        ' The boxes take the second column and stretch across it.
         tlpInfinitive.ColumnCount = 2
+        If tlpInfinitive.ColumnStyles.Count < 2 Then tlpInfinitive.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
         ReDim txtInfinitive(Sprachart.Infinitive.Count - 1)
         For i As Integer = 0 To Sprachart.Infinitive.Count - 1
             tlpInfinitive.Controls.Add(NeuesLabel(Übersetzen.Übersetze(Sprachart.Infinitive(i))), 0, i)
@@ -224,11 +226,13 @@ Partial Public Class uscVerbKonjugation
             End With
         Next
         tbcZeiten.Visible = tbcZeiten.TabCount > 0
+        ' The height of the tab row is known once the tab control has its handle.
+        Dim Griff As IntPtr = tbcZeiten.Handle
         tbcZeiten.Height = tbcZeiten.Height - tbcZeiten.DisplayRectangle.Height + Zeilen * 26 + 6
     End Sub
 
     Private Function NeueTextBox(ByVal Tag As String) As TextBox
-        Dim Box As New TextBox With {.Tag = Tag}
+        Dim Box As New TextBox With {.Tag = Tag, .Anchor = AnchorStyles.Left Or AnchorStyles.Right}
         AddHandler Box.Validating, AddressOf TextBoxValidate
         AddHandler Box.GotFocus, AddressOf Sonderzeichen.TextGotFocus
         AddHandler Box.KeyDown, Sub(sender, e) Sonderzeichen.SonderzeichenEinfügen(e)
