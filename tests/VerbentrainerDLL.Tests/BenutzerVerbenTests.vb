@@ -26,10 +26,7 @@ Public Class BenutzerVerbenTests
         Assert.True(Geöffnet.Einstellungen.NurUnregelmäßige)
         Assert.True(Geöffnet.Einstellungen.InfinitivImmer)
 
-        Dim Spanisch As New Hauptverben.clsVerbenDatei(Ordner)
-        Spanisch.Dateiname = Ordner & "Spanish.uvd"
-        Spanisch.SprachArt.SprachName = "Spanish"
-        Spanisch.Speichern()
+        NeueDatei(Ordner, "Spanish").Speichern()
         IO.File.Copy(Ordner & "Anna-French.uvb", Ordner & "Anna-Spanish.uvb")
         Dim Fehler As Exception = Assert.ThrowsAny(Of Exception)(Function() New clsVerbenDatei("Spanish", "Anna", Ordner))
         Assert.Equal("FSEFrench", Fehler.Message)

@@ -20,12 +20,9 @@ Module Hilfen
     ''' only its infinitives.
     ''' </summary>
     Function NeueFranzösischeDatei(ByVal Ordner As String) As Hauptverben.clsVerbenDatei
-        Dim Datei As New Hauptverben.clsVerbenDatei(Ordner)
-        Datei.Dateiname = Ordner & "French.uvd"
-        Datei.SprachArt.SprachName = "French"
-        For Each Sprache As String In {"German", "French", "English"}
-            Datei.InfinitivHinzufügen(Sprache)
-        Next
+        Dim Datei As Hauptverben.clsVerbenDatei = NeueDatei(Ordner, "French")
+        Datei.InfinitivHinzufügen("German", 0)
+        Datei.InfinitivHinzufügen("English")
         Datei.ZeitHinzufügen("présent", 6, "je|tu|il|nous|vous|ils")
         Datei.ZeitHinzufügen("participe passé", 1, "leer")
         Dim Aller As Hauptverben.clsVerb = Datei.Verben.Add()
@@ -35,6 +32,17 @@ Module Hilfen
         Aller.Unregelmäßig = True
         Datei.Verben.Add().Infinitive = {"sprechen", "parler", "to speak"}
         Datei.Speichern()
+        Return Datei
+    End Function
+
+    ''' <summary>
+    ''' A new, unsaved verb file Ordner/Sprache.uvd whose one language is its own.
+    ''' </summary>
+    Function NeueDatei(ByVal Ordner As String, ByVal Sprache As String) As Hauptverben.clsVerbenDatei
+        Dim Datei As New Hauptverben.clsVerbenDatei(Ordner)
+        Datei.Dateiname = Ordner & Sprache & ".uvd"
+        Datei.SprachArt.SprachName = Sprache
+        Datei.InfinitivHinzufügen(Sprache)
         Return Datei
     End Function
 

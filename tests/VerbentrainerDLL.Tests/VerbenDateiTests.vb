@@ -4,10 +4,7 @@ Public Class VerbenDateiTests
     <Fact>
     Public Sub VerbdateiKommtGespeichertUndGeöffnetGleichZurück()
         Dim Ordner As String = NeuerOrdner()
-        Dim Datei As New clsVerbenDatei(Ordner)
-        Datei.Dateiname = Ordner & "French.uvd"
-        Datei.SprachArt.SprachName = "French"
-        Datei.InfinitivHinzufügen("French")
+        Dim Datei As clsVerbenDatei = NeueDatei(Ordner, "French")
         Datei.ZeitHinzufügen("présent", 6, "je|tu|il|nous|vous|ils")
         Dim Verb As clsVerb = Datei.Verben.Add()
         Verb.Infinitive(0) = "aller"
@@ -40,10 +37,7 @@ Public Class VerbenDateiTests
     <Fact>
     Public Sub SpanischeZusammengesetzteFormenWerdenBeimÖffnenErgänztUndLeerGespeichert()
         Dim Ordner As String = NeuerOrdner()
-        Dim Datei As New clsVerbenDatei(Ordner)
-        Datei.Dateiname = Ordner & "Spanish.uvd"
-        Datei.SprachArt.SprachName = "Spanish"
-        Datei.InfinitivHinzufügen("Spanish")
+        Dim Datei As clsVerbenDatei = NeueDatei(Ordner, "Spanish")
         For t As Integer = 0 To 8
             Datei.ZeitHinzufügen("Zeit" & t, 6, "yo|tú|él|nosotros|vosotros|ellos")
         Next
@@ -120,10 +114,7 @@ Public Class VerbenDateiTests
     Public Sub ItalienischeDateiMitPartizipVerschiebtDieZeitenDerVerben()
         mdlVerbentrainerDLL.Einstellungen = New clsEinstellungen(NeuerOrdner(), New ComboBox)
         Dim Benutzer As String = NeuerOrdner(), Neu As String = NeuerOrdner()
-        Dim Alt As New clsVerbenDatei(Benutzer)
-        Alt.Dateiname = Benutzer & "Italian.uvd"
-        Alt.SprachArt.SprachName = "Italian"
-        Alt.InfinitivHinzufügen("Italian")
+        Dim Alt As clsVerbenDatei = NeueDatei(Benutzer, "Italian")
         For Each Zeit As String In {"presente", "passato", "futuro"}
             Alt.ZeitHinzufügen(Zeit, 6, "io|tu|lui|noi|voi|loro")
         Next
@@ -134,10 +125,7 @@ Public Class VerbenDateiTests
         Verb.Zeiten(2).Personen(0) = "parlerò"
         Alt.Speichern()
 
-        Dim Neue As New clsVerbenDatei(Neu)
-        Neue.Dateiname = Neu & "Italian.uvd"
-        Neue.SprachArt.SprachName = "Italian"
-        Neue.InfinitivHinzufügen("Italian")
+        Dim Neue As clsVerbenDatei = NeueDatei(Neu, "Italian")
         Neue.ZeitHinzufügen("gerundio", 1, "leer")
         Neue.ZeitHinzufügen("participo", 1, "leer")
         For Each Zeit As String In {"presente", "passato", "futuro"}
