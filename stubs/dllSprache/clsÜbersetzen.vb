@@ -34,7 +34,7 @@ Public Class clsÜbersetzen
         Dim Schlüssel As String = TryCast(Control.Tag, String)
         If String.IsNullOrEmpty(Schlüssel) Then Schlüssel = Control.Name
         Dim Text As String = Nothing
-        If Schlüssel IsNot Nothing AndAlso Tabelle.TryGetValue(Schlüssel, Text) Then Control.Text = Text
+        If Tabelle.TryGetValue(Schlüssel, Text) Then Control.Text = Text
         For Each Kind As Control In Control.Controls
             ÜbersetzeControl(Kind)
         Next
