@@ -295,16 +295,17 @@ Public Class clsVerbenDatei
             Next
         ElseIf altePos <> PositionsIndex Then
             Dim ausgeschnitten As String
-            For i As Integer = altePos To PositionsIndex + 1 Step -1
-                SprachArt.Infinitive(i) = SprachArt.Infinitive(i - 1)
+            Dim Schritt As Integer = Math.Sign(PositionsIndex - altePos)
+            For i As Integer = altePos To PositionsIndex - Schritt Step Schritt
+                SprachArt.Infinitive(i) = SprachArt.Infinitive(i + Schritt)
             Next
             SprachArt.Infinitive(PositionsIndex) = Sprache
 
             For i As Integer = 0 To Verben.Count - 1
                 With Verben(i)
                     ausgeschnitten = .Infinitive(altePos)
-                    For ii As Integer = altePos To PositionsIndex + 1 Step -1
-                        .Infinitive(ii) = .Infinitive(ii - 1)
+                    For ii As Integer = altePos To PositionsIndex - Schritt Step Schritt
+                        .Infinitive(ii) = .Infinitive(ii + Schritt)
                     Next
                     .Infinitive(PositionsIndex) = ausgeschnitten
                 End With

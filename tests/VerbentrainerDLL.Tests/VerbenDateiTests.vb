@@ -14,19 +14,21 @@ Public Class VerbenDateiTests
         Datei.InfinitivHinzufügen("German", 0)
         Datei.InfinitivHinzufügen("English", 1)
         Verb.Infinitive(1) = "to go"
+        Verb.Infinitive(0) = "gehen"
+        Datei.InfinitivHinzufügen("German", 2)
         Datei.ZeitHinzufügen("participe passé", 1, "leer")
         Datei.Verben(0).Zeiten(1).Personen(0) = "allé"
         Datei.Speichern()
 
         Dim Geöffnet As clsVerbenDatei = Öffne(Ordner, "French")
-        Assert.Equal({"German", "English", "French"}, Geöffnet.SprachArt.Infinitive.iInfinitiv)
+        Assert.Equal({"English", "French", "German"}, Geöffnet.SprachArt.Infinitive.iInfinitiv)
         Assert.Equal("participe passé", Geöffnet.SprachArt.Zeiten(1).Name)
         Assert.Equal(1, Geöffnet.SprachArt.Zeiten(1).AnzahlPersonen)
         Assert.Equal("je|tu|il|nous|vous|ils", Geöffnet.SprachArt.Zeiten(0).PersonenNamen)
         Assert.Equal(1, Geöffnet.Verben.Count)
         With Geöffnet.Verben(0)
             Assert.Equal(Verb.Key, .Key)
-            Assert.Equal({"", "to go", "aller"}, .Infinitive)
+            Assert.Equal({"to go", "aller", "gehen"}, .Infinitive)
             Assert.Equal({"", "vas", "", "", "", ""}, .Zeiten(0).Personen)
             Assert.True(.Zeiten(0).Unregelmäßig)
             Assert.Equal("allé", .Zeiten(1).Personen(0))
