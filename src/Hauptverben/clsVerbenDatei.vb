@@ -477,6 +477,14 @@ WeiterMitNaechstemVerb:
 
                 Dim Index As Integer
                 For i As Integer = 0 To Verb.Verben.Count - 1
+                    ' The new file's verb gets empty slots for this file's own languages and tenses.
+                    With Verb.Verben(i)
+                        ReDim Preserve .Infinitive(SprachArt.Infinitive.Count - 1)
+                        For x As Integer = .Zeiten.Length To SprachArt.Zeiten.Count - 1
+                            ReDim Preserve .Zeiten(x)
+                            .Zeiten(x) = New clsVerbZeit(SprachArt.Zeiten(x).AnzahlPersonen)
+                        Next
+                    End With
                     Index = Verben.IndexOfKey(Verb.Verben(i).Key)
                     If Index = -1 Then
                         Verben.Add(Verb.Verben(i))

@@ -99,10 +99,15 @@ Public Class VerbenDateiTests
         Neue.Speichern()
 
         Dim Datei As clsVerbenDatei = Öffne(Benutzer, "French")
+        Datei.InfinitivHinzufügen("Welsh")
+        Datei.ZeitHinzufügen("futur", 6, "je|tu|il|nous|vous|ils")
         Assert.True(Datei.NeueDateiHinzufügen(Neu & "French.uvd"))
 
         Dim Gemischt As clsVerbenDatei = Öffne(Benutzer, "French")
-        Assert.Equal({"Spanish", "German", "French", "English"}, Gemischt.SprachArt.Infinitive.iInfinitiv)
+        Assert.Equal({"Spanish", "German", "French", "English", "Welsh"}, Gemischt.SprachArt.Infinitive.iInfinitiv)
+        Assert.Equal("futur", Gemischt.SprachArt.Zeiten(2).Name)
+        Assert.Equal("", Gemischt.Verben(0).Infinitive(4))
+        Assert.Equal(6, Gemischt.Verben(0).Zeiten(2).Personen.Length)
         Assert.Equal(3, Gemischt.Verben.Count)
         Assert.Equal("vais!", Gemischt.Verben(0).Zeiten(0).Personen(0))
         Assert.Equal("", Gemischt.Verben(1).Zeiten(0).Personen(0))
