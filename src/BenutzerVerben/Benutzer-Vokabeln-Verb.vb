@@ -124,8 +124,9 @@ Public Class clsVerben
                 'Prüfen ob Verb ausgefüllt ist
                 HVerb = Me.hVerben.VerbByKey(Me.vVerb(Fehler).Key)
                 ' A list containing -1 makes IstLeer False, so then every verb passing the
-                ' irregular filter is accepted.
-                If (NurUnregelmäßige = False OrElse HVerb.Unregelmäßig) AndAlso Not HVerb.IstLeer(Zeiten) Then
+                ' irregular filter is accepted. Under NurUnregelmäßige only irregular tenses count,
+                ' as in the tense draw below.
+                If (NurUnregelmäßige = False OrElse HVerb.Unregelmäßig) AndAlso Not HVerb.IstLeer(Array.FindAll(Zeiten, Function(Z) Z = -1 OrElse Not NurUnregelmäßige OrElse HVerb.Zeiten(Z).Unregelmäßig)) Then
                     Exit Do
                 End If
                 i += 1

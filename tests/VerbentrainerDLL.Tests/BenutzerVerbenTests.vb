@@ -55,6 +55,17 @@ Public Class BenutzerVerbenTests
             Threading.Thread.Sleep(2)
         Next
         Assert.True(Gewählt > 20)
+
+        ' Only irregular verbs: "aller" keeps a filled regular présent beside an empty irregular
+        ' participle, so no verb has a tense to ask, and both choices give up with -1.
+        Datei.Verben.hVerben(0).Zeiten(0).Unregelmäßig = False
+        Datei.Verben.hVerben(0).Zeiten(1).Personen(0) = Nothing
+        For Versuch As Integer = 1 To 30
+            Dim Suche As Threading.Tasks.Task(Of Integer) = Threading.Tasks.Task.Run(Function() Datei.Verben.GetNextVerb({0, 1}, 0, True, False))
+            Assert.True(Suche.Wait(5000))
+            Assert.Equal(-1, Suche.Result)
+            Threading.Thread.Sleep(2)
+        Next
     End Sub
 
     <Fact>
