@@ -103,9 +103,11 @@ Public Class clsVerbenDatei
 
                         ' For Spanish, tense 9 person 0 holds the participle. Any empty person is
                         ' filled with the generated compound form. For example, participle
-                        ' "hablado" with tense 5, person 2 gives "ha hablado".
+                        ' "hablado" with tense 5, person 2 gives "ha hablado". A tense without a
+                        ' node stays Nothing here too.
                         If SprachArt.SprachName.ToLower = "spanish" AndAlso zZeiten(9) IsNot Nothing AndAlso zZeiten(9).Personen(0).Trim.Length > 0 Then
                             For t As Integer = 0 To SprachArt.Zeiten.Count - 1
+                                If zZeiten(t) Is Nothing Then Continue For
                                 For p As Integer = 0 To zZeiten(t).Personen.Length - 1
                                     If String.IsNullOrEmpty(zZeiten(t).Personen(p)) Then
                                         zZeiten(t).Personen(p) = GetZusammengesetzteZeit(t, p, zZeiten(9).Personen(0))

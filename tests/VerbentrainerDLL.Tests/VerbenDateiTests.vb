@@ -59,6 +59,15 @@ Public Class VerbenDateiTests
         Dim Zeit5 As Xml.XmlElement = LeseXml(Ordner & "Spanish.uvd").SelectSingleNode("Verbentrainer/Verben/Verb/Zeiten/Zeit[@Index='5']")
         Assert.Equal("", Zeit5.GetAttribute("Person2"))
         Assert.Equal("has habladito", Zeit5.GetAttribute("Person1"))
+
+        ' A verb without a node for one tense still opens, and that tense stays Nothing.
+        Dim Dokument As Xml.XmlDocument = LeseXml(Ordner & "Spanish.uvd")
+        Dim Zeiten As Xml.XmlNode = Dokument.SelectSingleNode("Verbentrainer/Verben/Verb/Zeiten")
+        Zeiten.RemoveChild(Zeiten.SelectSingleNode("Zeit[@Index='5']"))
+        Using Zip As New IO.Compression.GZipStream(IO.File.Create(Ordner & "Spanish.uvd"), IO.Compression.CompressionMode.Compress)
+            Dokument.Save(Zip)
+        End Using
+        Assert.Null(Öffne(Ordner, "Spanish").Verben(0).Zeiten(5))
     End Sub
 
     <Fact>
