@@ -4,6 +4,8 @@ Public Module mdlVerbentrainerDLL
     Public DeutschÜbersetzung As String = My.Resources.German
     Public EnglishÜbersetzung As String = My.Resources.English
     Private ReadOnly VerbenPfad As String = System.IO.Path.Combine(Application.StartupPath, "Verben")
+    ' One generator for every draw: generators made within the same tick repeat each other.
+    Friend ReadOnly Zufall As New Random
     ''' <summary>
     ''' Speicherungspfad is joined with &amp; and must end in a path separator. Existing .uvd files
     ''' get merged and missing ones copied; the newest source write time is stored.

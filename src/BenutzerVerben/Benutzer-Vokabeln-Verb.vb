@@ -75,7 +75,7 @@ Public Class clsVerben
         Dim Akt As Integer
         Dim HVerb As Integer = -1
         Dim FixLength As Integer
-        Dim Ran As New Random
+        Dim Ran As Random = Zufall
         FixLength = Ran.Next(0, Me.Count)
         Akt = FixLength
         Dim Re As Integer
@@ -111,7 +111,7 @@ Public Class clsVerben
         '<param name="Zeit" />Die abzufragende Zeit
         '<param name="NurUnregelmäßige" />Gibt an ob nur unregelmäßige Verben unterstützt werden sollen
         '<param name="InfinitivImmer" />Gibt an ob die Infinitive immer dabei sein sollen
-        Dim Ran As New Random
+        Dim Ran As Random = Zufall
         Dim i As Integer = 0
         Dim Fehler As Integer
         ' One call in three (Next(0, 3) yields 0, 1 or 2) picks a verb at random instead of the
@@ -188,7 +188,7 @@ Public Class clsVerb
         Zeit = -2
         Dim Relevanz As Integer
         Dim Akt As Integer
-        Dim Rand As New Random
+        Dim Rand As Random = Zufall
         Akt = Rand.Next(0, Zeiten.Length)
         Dim FixLength As Integer = Akt
         Dim Ps As Integer
@@ -239,7 +239,7 @@ Public Class clsVerb
         If Now.Subtract(Me.ZuletztGelernt).TotalMinutes <= 2 Then
             ' A verb practised in the last two minutes scores only 1 to 4, which keeps it near the
             ' bottom. Zeit still holds the tense found above.
-            Return 1 + New Random().Next(0, 4)
+            Return 1 + Zufall.Next(0, 4)
         End If
         If InfinitivImmer Then
             ' The infinitive score can raise the returned value but never changes Zeit.
@@ -277,7 +277,7 @@ Public Class clsStatistik
         Else
             If Falsch = 0 Then
                 ' Never answered: a random 70 to 109.
-                Relevanz = 70 + New Random().Next(0, 40)
+                Relevanz = 70 + Zufall.Next(0, 40)
             Else
                 ' Only wrong answers; e.g. 2 wrong gives 116.
                 Relevanz = 90 + Falsch * 13

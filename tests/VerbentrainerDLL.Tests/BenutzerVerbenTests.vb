@@ -41,8 +41,7 @@ Public Class BenutzerVerbenTests
             Datei.Verben.Add(Hauptdatei.Verben(i).Key)
         Next
         ' Both the random and the most relevant choice skip "parler", whose tenses are empty; the
-        ' random one may give up with -1. Each try waits for a new tick, since Random is seeded by
-        ' it.
+        ' random one may give up with -1.
         Dim Gewählt As Integer = 0
         For Versuch As Integer = 1 To 30
             Dim Zeit As Integer = -5
@@ -52,7 +51,6 @@ Public Class BenutzerVerbenTests
                 Assert.Contains(Zeit, {0, 1})
                 Gewählt += 1
             End If
-            Threading.Thread.Sleep(2)
         Next
         Assert.True(Gewählt > 20)
 
@@ -64,7 +62,6 @@ Public Class BenutzerVerbenTests
             Dim Suche As Threading.Tasks.Task(Of Integer) = Threading.Tasks.Task.Run(Function() Datei.Verben.GetNextVerb({0, 1}, 0, True, False))
             Assert.True(Suche.Wait(5000))
             Assert.Equal(-1, Suche.Result)
-            Threading.Thread.Sleep(2)
         Next
     End Sub
 
