@@ -22,27 +22,27 @@ Public Class clsEinstellungen
 
     Public Sub Speichern()
         Try
-            Dim Datei As New IO.StreamWriter(SpeicherungsOrdner & "Sprachen.ein", False, System.Text.Encoding.UTF8)
+            Using Datei As New IO.StreamWriter(SpeicherungsOrdner & "Sprachen.ein", False, System.Text.Encoding.UTF8)
 
-            ' The file format number comes first.
-            Datei.WriteLine(5)
-            Datei.WriteLine(ProgrammSprache)
-            Datei.WriteLine(AutoUpdate)
-            Datei.WriteLine(ÄnderungenSchicken)
-            ' Stored as UTC with a trailing Z, so the value does not depend on the local time
-            ' zone.
-            Datei.WriteLine(LetztesUpdate.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ssZ"))
-            Datei.WriteLine(LetztesVerbendateiUpdate.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ssZ"))
-            Datei.WriteLine(Installationsdatum.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ssZ"))
+                ' The file format number comes first.
+                Datei.WriteLine(5)
+                Datei.WriteLine(ProgrammSprache)
+                Datei.WriteLine(AutoUpdate)
+                Datei.WriteLine(ÄnderungenSchicken)
+                ' Stored as UTC with a trailing Z, so the value does not depend on the local time
+                ' zone.
+                Datei.WriteLine(LetztesUpdate.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ssZ"))
+                Datei.WriteLine(LetztesVerbendateiUpdate.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ssZ"))
+                Datei.WriteLine(Installationsdatum.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ssZ"))
 
-            ' Two lines per user: the name, then ZuletztGelernt at the same index. ZuletztGelernt
-            ' needs an entry for every combo box item.
-            For x = 0 To cmbBenutzer.Items.Count - 1
-                Datei.WriteLine(cmbBenutzer.Items(x))
-                Datei.WriteLine(ZuletztGelernt(x))
-            Next
+                ' Two lines per user: the name, then ZuletztGelernt at the same index.
+                ' ZuletztGelernt needs an entry for every combo box item.
+                For x = 0 To cmbBenutzer.Items.Count - 1
+                    Datei.WriteLine(cmbBenutzer.Items(x))
+                    Datei.WriteLine(ZuletztGelernt(x))
+                Next
 
-            Datei.Close()
+            End Using
 
         Catch
         End Try
