@@ -50,9 +50,13 @@ Public Class clsVerbenDatei
         Dim Document As New XmlDocument
         ' Stops the document from fetching external DTDs or entities while loading.
         Document.XmlResolver = Nothing
-        Document.Load(Zip)
-        ' Closing the GZipStream also closes the file stream beneath it.
-        Zip.Close()
+        Try
+            Document.Load(Zip)
+        Finally
+            ' Closing the GZipStream also closes the file stream beneath it, even when loading
+            ' fails.
+            Zip.Close()
+        End Try
 
         Dim Verben As XmlElement = Document.SelectSingleNode("Verbentrainer/Verben")
         ' A file of another language is rejected with a message of "FSE" followed by the stored
@@ -165,10 +169,13 @@ Public Class clsVerbenDatei
         Dim Zip As New GZipStream(Datei, CompressionMode.Compress)
         Dim XmlWriter As New XmlTextWriter(Zip, Encoding.UTF8)
         XmlWriter.Formatting = Formatting.None
-        Document.Save(XmlWriter)
-        ' Closing the writer closes the gzip and file streams; the compressed data is complete
-        ' only after this.
-        XmlWriter.Close()
+        Try
+            Document.Save(XmlWriter)
+        Finally
+            ' Closing the writer closes the gzip and file streams, even when writing fails; the
+            ' compressed data is complete only after this.
+            XmlWriter.Close()
+        End Try
     End Sub
 End Class
 End Namespace

@@ -250,11 +250,14 @@ Public Class clsVerbenDatei
         fs = New IO.FileStream(Dateiname, IO.FileMode.Create, IO.FileAccess.Write)
         gzs = New GZipStream(fs, CompressionMode.Compress)
         ' The XmlTextWriter owns the GZipStream, which owns the file. Closing the writer flushes
-        ' the GZip trailer and closes all three.
+        ' the GZip trailer and closes all three, even when writing fails.
         xtw = New XmlTextWriter(gzs, System.Text.Encoding.UTF8)
         xtw.Formatting = Formatting.None
-        xmlizer.Save(xtw)
-        xtw.Close()
+        Try
+            xmlizer.Save(xtw)
+        Finally
+            xtw.Close()
+        End Try
     End Sub
 
     ''' <summary>
