@@ -35,17 +35,16 @@ Public Class clsSonderzeichenAnzeigen
                 SonderzeichenDatei.ReadLine()
                 SonderzeichenDatei.ReadLine()
                 Do While SonderzeichenDatei.Peek <> -1
-                    ' Add takes the character first, so this first line is stored as the inserted
-                    ' character and the next one as its shortcut. An empty line makes Chars(0)
-                    ' throw, which ends reading.
-                    neuShortcut = SonderzeichenDatei.ReadLine.Chars(0)
+                    ' The first line is the inserted character and the next one its shortcut.
+                    ' An empty line makes Chars(0) throw, which ends reading.
                     neuSonderzeichen = SonderzeichenDatei.ReadLine.Chars(0)
+                    neuShortcut = SonderzeichenDatei.ReadLine.Chars(0)
                     If Version >= 2 Then
                         neuTaste = SonderzeichenDatei.ReadLine
-                        Sonderzeichen.Add(neuShortcut, neuSonderzeichen, neuTaste)
+                        Sonderzeichen.Add(neuSonderzeichen, neuShortcut, neuTaste)
                     Else
                         ' Version 1 files have no modifier line, so every shortcut then uses Ctrl.
-                        Sonderzeichen.Add(neuShortcut, neuSonderzeichen, eTasten.Strg)
+                        Sonderzeichen.Add(neuSonderzeichen, neuShortcut, eTasten.Strg)
                     End If
                 Loop
             Catch Ex As Exception
