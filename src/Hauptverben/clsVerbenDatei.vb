@@ -169,7 +169,7 @@ Public Class clsVerbenDatei
         Dim xnRoot As XmlNode = xmlizer.CreateElement("Verbentrainer")
         Dim gzs As GZipStream
         Dim fs As IO.FileStream
-        Dim xnPerson As XmlNode
+        Dim xnInfinitiv As XmlNode
         Dim xtw As XmlTextWriter
         'SprachArt
         Dim xnSprachArt As XmlNode = xmlizer.CreateElement("SprachArt")
@@ -177,10 +177,10 @@ Public Class clsVerbenDatei
         'Infinitive
         Dim xnInfinitive As XmlNode = xmlizer.CreateElement("Infinitive")
         For i As Integer = 0 To SprachArt.Infinitive.Count - 1
-            xnPerson = xmlizer.CreateElement("Infinitiv")
-            xnPerson.Attributes.Append(xmlizer.CreateAttribute("Index")).Value = i.ToString
-            xnPerson.InnerText = SprachArt.Infinitive(i)
-            xnInfinitive.AppendChild(xnPerson)
+            xnInfinitiv = xmlizer.CreateElement("Infinitiv")
+            xnInfinitiv.Attributes.Append(xmlizer.CreateAttribute("Index")).Value = i.ToString
+            xnInfinitiv.InnerText = SprachArt.Infinitive(i)
+            xnInfinitive.AppendChild(xnInfinitiv)
         Next
         xnSprachArt.AppendChild(xnInfinitive)
 
@@ -338,16 +338,16 @@ Public Class clsVerbenDatei
     ''' verb with Now and returns False. Any exception also gives False.
     ''' </summary>
     Function CompareToOld(ByVal Datei As String, ByVal ÄndereGeändertAm As Boolean) As Boolean
-        Dim alle As New clsVerbenDatei(IO.Path.GetDirectoryName(Datei))
+        Dim AlteDatei As New clsVerbenDatei(IO.Path.GetDirectoryName(Datei))
         Dim Index As Integer
         Dim AnzahlVerbenGeändert As Integer
         Try
-            alle.Öffnen(IO.Path.GetFileNameWithoutExtension(Datei))
-            For i As Integer = 0 To alle.Verben.Count - 1
-                Index = Verben.IndexOfKey(alle.Verben(i).Key)
+            AlteDatei.Öffnen(IO.Path.GetFileNameWithoutExtension(Datei))
+            For i As Integer = 0 To AlteDatei.Verben.Count - 1
+                Index = Verben.IndexOfKey(AlteDatei.Verben(i).Key)
                 If Index > -1 Then
-                    For x As Integer = 0 To alle.SprachArt.Infinitive.Count - 1
-                        If alle.Verben(i).Infinitive(x) <> Verben(Index).Infinitive(x) Then
+                    For x As Integer = 0 To AlteDatei.SprachArt.Infinitive.Count - 1
+                        If AlteDatei.Verben(i).Infinitive(x) <> Verben(Index).Infinitive(x) Then
                             If ÄndereGeändertAm Then
                                 AnzahlVerbenGeändert += 1
                                 Verben(Index).GeändertAm = Now
@@ -361,8 +361,8 @@ Public Class clsVerbenDatei
                     Next
                     ' Languages added since the old file count as a change only when the verb has
                     ' text in them.
-                    If alle.SprachArt.Infinitive.Count < SprachArt.Infinitive.Count Then
-                        For x As Integer = alle.SprachArt.Infinitive.Count To SprachArt.Infinitive.Count - 1
+                    If AlteDatei.SprachArt.Infinitive.Count < SprachArt.Infinitive.Count Then
+                        For x As Integer = AlteDatei.SprachArt.Infinitive.Count To SprachArt.Infinitive.Count - 1
                             If Not String.IsNullOrEmpty(Verben(Index).Infinitive(x)) Then
                                 If ÄndereGeändertAm Then
                                     AnzahlVerbenGeändert += 1
@@ -374,8 +374,8 @@ Public Class clsVerbenDatei
                             End If
                         Next
                     End If
-                    For x As Integer = 0 To alle.SprachArt.Zeiten.Count - 1
-                        If alle.Verben(i).Zeiten(x).Unregelmäßig <> Verben(Index).Zeiten(x).Unregelmäßig Then
+                    For x As Integer = 0 To AlteDatei.SprachArt.Zeiten.Count - 1
+                        If AlteDatei.Verben(i).Zeiten(x).Unregelmäßig <> Verben(Index).Zeiten(x).Unregelmäßig Then
                             If ÄndereGeändertAm Then
                                 AnzahlVerbenGeändert += 1
                                 Verben(Index).GeändertAm = Now
@@ -384,8 +384,8 @@ Public Class clsVerbenDatei
                                 Return True
                             End If
                         End If
-                        For ii As Integer = 0 To alle.SprachArt.Zeiten(x).AnzahlPersonen - 1
-                            If alle.Verben(i).Zeiten(x).Personen(ii) <> Verben(Index).Zeiten(x).Personen(ii) Then
+                        For ii As Integer = 0 To AlteDatei.SprachArt.Zeiten(x).AnzahlPersonen - 1
+                            If AlteDatei.Verben(i).Zeiten(x).Personen(ii) <> Verben(Index).Zeiten(x).Personen(ii) Then
                                 If ÄndereGeändertAm Then
                                     AnzahlVerbenGeändert += 1
                                     Verben(Index).GeändertAm = Now
@@ -398,8 +398,8 @@ Public Class clsVerbenDatei
                     Next
                     ' Tenses added since the old file likewise count only when some person is
                     ' filled.
-                    If alle.SprachArt.Zeiten.Count < SprachArt.Zeiten.Count Then
-                        For x As Integer = alle.SprachArt.Zeiten.Count To SprachArt.Zeiten.Count - 1
+                    If AlteDatei.SprachArt.Zeiten.Count < SprachArt.Zeiten.Count Then
+                        For x As Integer = AlteDatei.SprachArt.Zeiten.Count To SprachArt.Zeiten.Count - 1
                             For ii As Integer = 0 To SprachArt.Zeiten(x).AnzahlPersonen - 1
                                 If Not String.IsNullOrEmpty(Verben(Index).Zeiten(x).Personen(ii)) Then
                                     If ÄndereGeändertAm Then
@@ -420,7 +420,7 @@ WeiterMitNaechstemVerb:
             ' only in the old file are not checked.
             If Not ÄndereGeändertAm Then
                 For i As Integer = 0 To Verben.Count - 1
-                    If alle.Verben.IndexOfKey(Verben(i).Key) = -1 Then
+                    If AlteDatei.Verben.IndexOfKey(Verben(i).Key) = -1 Then
                         Return True
                     End If
                 Next
@@ -439,15 +439,15 @@ WeiterMitNaechstemVerb:
     Function NeueDateiHinzufügen(ByVal Datei As String) As Boolean
         Try
             If IO.File.Exists(Datei) AndAlso IO.File.GetLastWriteTime(Datei) > Einstellungen.LetztesVerbendateiUpdate Then
-                Dim Verb As New clsVerbenDatei(IO.Path.GetDirectoryName(Datei))
-                Verb.Öffnen(IO.Path.GetFileNameWithoutExtension(Datei))
+                Dim NeueDatei As New clsVerbenDatei(IO.Path.GetDirectoryName(Datei))
+                NeueDatei.Öffnen(IO.Path.GetFileNameWithoutExtension(Datei))
                 ' Italian migration. A current file with 3 six-person tenses, merged with a new
                 ' file whose first tense has one person, gets "gerundio" and "participo" inserted
                 ' as tenses 0 and 1. The old tenses shift to 2..4, and every verb's tenses are
                 ' shifted to match.
                 If IO.Path.GetFileNameWithoutExtension(Datei).ToLower = "italian" _
                     AndAlso SprachArt.Zeiten(0).AnzahlPersonen = 6 _
-                    AndAlso Verb.SprachArt.Zeiten(0).AnzahlPersonen = 1 _
+                    AndAlso NeueDatei.SprachArt.Zeiten(0).AnzahlPersonen = 1 _
                     AndAlso SprachArt.Zeiten.Count = 3 Then
                     ReDim Preserve SprachArt.Zeiten.zZeit(SprachArt.Zeiten.Count + 1)
                     For x As Integer = SprachArt.Zeiten.Count - 3 To 0 Step -1
@@ -465,44 +465,44 @@ WeiterMitNaechstemVerb:
                     Next
                 End If
                 ' Languages are placed at the positions they have in the new file.
-                For i As Integer = 0 To Verb.SprachArt.Infinitive.Count - 1
-                    InfinitivHinzufügen(Verb.SprachArt.Infinitive(i), i)
+                For i As Integer = 0 To NeueDatei.SprachArt.Infinitive.Count - 1
+                    InfinitivHinzufügen(NeueDatei.SprachArt.Infinitive(i), i)
                 Next
 
 
-                For i As Integer = 0 To Verb.SprachArt.Zeiten.Count - 1
+                For i As Integer = 0 To NeueDatei.SprachArt.Zeiten.Count - 1
                     ' True while i is within the existing tenses. There the name is taken from the
                     ' new file, and beyond them the tense is added.
                     If Not SprachArt.Zeiten.Count - 1 < i Then
-                        SprachArt.Zeiten(i).Name = Verb.SprachArt.Zeiten(i).Name
+                        SprachArt.Zeiten(i).Name = NeueDatei.SprachArt.Zeiten(i).Name
                     Else
-                        ZeitHinzufügen(Verb.SprachArt.Zeiten(i).Name, Verb.SprachArt.Zeiten(i).AnzahlPersonen, Verb.SprachArt.Zeiten(i).PersonenNamen)
+                        ZeitHinzufügen(NeueDatei.SprachArt.Zeiten(i).Name, NeueDatei.SprachArt.Zeiten(i).AnzahlPersonen, NeueDatei.SprachArt.Zeiten(i).PersonenNamen)
                     End If
                 Next
 
                 Dim Index As Integer
-                For i As Integer = 0 To Verb.Verben.Count - 1
+                For i As Integer = 0 To NeueDatei.Verben.Count - 1
                     ' The new file's verb gets empty slots for this file's own languages and tenses.
-                    With Verb.Verben(i)
+                    With NeueDatei.Verben(i)
                         ReDim Preserve .Infinitive(SprachArt.Infinitive.Count - 1)
                         For x As Integer = .Zeiten.Length To SprachArt.Zeiten.Count - 1
                             ReDim Preserve .Zeiten(x)
                             .Zeiten(x) = New clsVerbZeit(SprachArt.Zeiten(x).AnzahlPersonen)
                         Next
                     End With
-                    Index = Verben.IndexOfKey(Verb.Verben(i).Key)
+                    Index = Verben.IndexOfKey(NeueDatei.Verben(i).Key)
                     If Index = -1 Then
-                        Verben.Add(Verb.Verben(i))
+                        Verben.Add(NeueDatei.Verben(i))
                     Else
                         ' A known key is replaced only when the new file's copy was changed later.
                         ' Unknown keys are added. Both cases store the new file's verb object.
-                        If Verben(Index).GeändertAm < Verb.Verben(i).GeändertAm Then
-                            Verben(Index) = Verb.Verben(i)
+                        If Verben(Index).GeändertAm < NeueDatei.Verben(i).GeändertAm Then
+                            Verben(Index) = NeueDatei.Verben(i)
                         End If
                     End If
                 Next
 
-                Verb = Nothing
+                NeueDatei = Nothing
 
                 Speichern()
 
