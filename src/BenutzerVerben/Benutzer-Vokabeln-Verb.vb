@@ -73,36 +73,35 @@ Public Class clsVerben
         'Zeit: gibt die Zeit mit der höchsten Relevanz zurück
         Dim HöchsteRelevanz As Integer = 0
         Dim Akt As Integer
-        Dim HVerb As Integer = -1
-        Dim FixLength As Integer
-        Dim Ran As Random = Zufall
-        FixLength = Ran.Next(0, Me.Count)
-        Akt = FixLength
+        Dim VerbIndex As Integer = -1
+        Dim Start As Integer
+        Start = Zufall.Next(0, Me.Count)
+        Akt = Start
         Dim Re As Integer
-        Dim HVerbKey As Hauptverben.clsVerb
+        Dim HVerb As Hauptverben.clsVerb
         Dim Zt As Integer
         Do
-            HVerbKey = Me.hVerben(hVerben.IndexOfKey(vVerb(Akt).Key))
-            If NurUnregelmäßige = False OrElse HVerbKey.Unregelmäßig Then
-                Re = vVerb(Akt).GetÜbenRelevanz(Zeiten, Zt, NurUnregelmäßige, HVerbKey, InfinitivImmer)
+            HVerb = Me.hVerben(hVerben.IndexOfKey(vVerb(Akt).Key))
+            If NurUnregelmäßige = False OrElse HVerb.Unregelmäßig Then
+                Re = vVerb(Akt).GetÜbenRelevanz(Zeiten, Zt, NurUnregelmäßige, HVerb, InfinitivImmer)
                 If Re > HöchsteRelevanz Then
                     HöchsteRelevanz = Re
                     Zeit = Zt
-                    HVerb = Akt
+                    VerbIndex = Akt
                 End If
             End If
             Akt += 1
             If Akt > Count - 1 Then
-                If FixLength = 0 Then
+                If Start = 0 Then
                     Exit Do
                 Else
                     Akt = 0
                 End If
             End If
-        Loop Until Akt = FixLength
+        Loop Until Akt = Start
 
 
-        Return HVerb
+        Return VerbIndex
     End Function
     Public Function GetNextVerb(ByVal Zeiten() As Integer, ByRef Zeit As Integer, ByVal NurUnregelmäßige As Boolean, _
                                 ByVal InfinitivImmer As Boolean) As Integer
@@ -111,18 +110,17 @@ Public Class clsVerben
         '<param name="Zeit" />Die abzufragende Zeit
         '<param name="NurUnregelmäßige" />Gibt an ob nur unregelmäßige Verben unterstützt werden sollen
         '<param name="InfinitivImmer" />Gibt an ob die Infinitive immer dabei sein sollen
-        Dim Ran As Random = Zufall
         Dim i As Integer = 0
-        Dim Fehler As Integer
+        Dim VerbIndex As Integer
         ' One call in three (Next(0, 3) yields 0, 1 or 2) picks a verb at random instead of the
         ' most relevant one.
-        If Ran.Next(0, 3) = 0 Then 'Relevante Verben zufällig abfragen
+        If Zufall.Next(0, 3) = 0 Then 'Relevante Verben zufällig abfragen
             Dim ii As Integer
             Dim HVerb As Hauptverben.clsVerb
             Do
-                Fehler = Ran.Next(0, Count)
+                VerbIndex = Zufall.Next(0, Count)
                 'Prüfen ob Verb ausgefüllt ist
-                HVerb = Me.hVerben.VerbByKey(Me.vVerb(Fehler).Key)
+                HVerb = Me.hVerben.VerbByKey(Me.vVerb(VerbIndex).Key)
                 ' A list containing -1 makes IstLeer False, so then every verb passing the
                 ' irregular filter is accepted. Under NurUnregelmäßige only irregular tenses count,
                 ' as in the tense draw below.
@@ -138,11 +136,11 @@ Public Class clsVerben
                 HVerb = Nothing
             Loop
             'Prüfen ob Verb zu der gewünschten Zeit ausgefüllt ist
-            Dim Verb As Hauptverben.clsVerb = Me.hVerben.VerbByKey(Me.vVerb(Fehler).Key)
+            Dim Verb As Hauptverben.clsVerb = Me.hVerben.VerbByKey(Me.vVerb(VerbIndex).Key)
             Do
                 ' Draws tenses until it hits -1 (the infinitives) or a tense that has a filled
                 ' person and passes the irregular filter.
-                Zeit = Zeiten(Ran.Next(0, Zeiten.Length))
+                Zeit = Zeiten(Zufall.Next(0, Zeiten.Length))
                 If Zeit > -1 Then
                     If NurUnregelmäßige = False OrElse Verb.Zeiten(Zeit).Unregelmäßig Then
                         For ii = 0 To Verb.Zeiten(Zeit).Personen.GetUpperBound(0)
@@ -157,10 +155,10 @@ Public Class clsVerben
             Loop
             Verb = Nothing
         Else 'Relevantestes Verb
-            Fehler = GetHöchsteRelevanz(Zeiten, Zeit, NurUnregelmäßige, InfinitivImmer)
+            VerbIndex = GetHöchsteRelevanz(Zeiten, Zeit, NurUnregelmäßige, InfinitivImmer)
         End If
         ' The result indexes this list, not the master list.
-        Return Fehler
+        Return VerbIndex
     End Function
 End Class
 
@@ -188,16 +186,15 @@ Public Class clsVerb
         Zeit = -2
         Dim Relevanz As Integer
         Dim Akt As Integer
-        Dim Rand As Random = Zufall
-        Akt = Rand.Next(0, Zeiten.Length)
-        Dim FixLength As Integer = Akt
+        Akt = Zufall.Next(0, Zeiten.Length)
+        Dim Start As Integer = Akt
         Dim Ps As Integer
         Do
             ' Under NurUnregelmäßige the infinitive slot counts only if some tense of the verb is
             ' irregular, and a tense counts only if that tense itself is.
             If NurUnregelmäßige AndAlso _
                 Not ((Zeiten(Akt) = -1 AndAlso Verb.Unregelmäßig) OrElse _
-                      (Zeiten(Akt) > -1 AndAlso Verb.Zeiten(Zeiten(Akt)).Unregelmäßig)) Then GoTo JT
+                      (Zeiten(Akt) > -1 AndAlso Verb.Zeiten(Zeiten(Akt)).Unregelmäßig)) Then GoTo NächsteZeit
             If Zeiten(Akt) > -1 Then
                 With Verb.Zeiten(Zeiten(Akt))
                     ' A tense counts only if at least one person form is filled; the loop stops at
@@ -224,16 +221,16 @@ Public Class clsVerb
                     Zeit = Zeiten(Akt)
                 End If
             End If
-        JT:
+        NächsteZeit:
             Akt += 1
             If Akt > Zeiten.Length - 1 Then
-                If FixLength = 0 Then
+                If Start = 0 Then
                     Exit Do
                 Else
                     Akt = 0
                 End If
             End If
-        Loop Until Akt = FixLength
+        Loop Until Akt = Start
 
         'Prüfen ob das Verb gerade erst gelernt wurde
         If Now.Subtract(Me.ZuletztGelernt).TotalMinutes <= 2 Then
