@@ -145,14 +145,14 @@ Partial Public Class uscVerbKonjugation
             ' Suppresses chkVerbUnregelmäßig_CheckedChanged so that setting the overall box does
             ' not overwrite every tense box.
             ZeigeVerb = True
-            Dim allaufClick As Boolean = True
-            For Each chkTag As clstxtZeiten In txtZeiten
-                If chkTag.chkUnregelmäßig.Checked = False Then
-                    allaufClick = False
+            Dim AlleUnregelmäßig As Boolean = True
+            For Each txtZeit As clstxtZeiten In txtZeiten
+                If txtZeit.chkUnregelmäßig.Checked = False Then
+                    AlleUnregelmäßig = False
                     Exit For
                 End If
             Next
-            chkVerbUnregelmäßig.Checked = allaufClick
+            chkVerbUnregelmäßig.Checked = AlleUnregelmäßig
             ZeigeVerb = False
             RaiseEvent UnregelmäßigGeändert()
         End If
@@ -248,8 +248,8 @@ Partial Public Class uscVerbKonjugation
             ' Suppresses chkUnregelmäßigChange for each tense box, which would otherwise reset the
             ' overall box mid-loop.
             Me.ZeigeVerb = True
-            For Each clsZeit As clstxtZeiten In txtZeiten
-                clsZeit.chkUnregelmäßig.Checked = chkVerbUnregelmäßig.Checked
+            For Each txtZeit As clstxtZeiten In txtZeiten
+                txtZeit.chkUnregelmäßig.Checked = chkVerbUnregelmäßig.Checked
             Next
             Me.ZeigeVerb = False
             Me.Verb.Unregelmäßig = chkVerbUnregelmäßig.Checked
@@ -266,9 +266,9 @@ Partial Public Class uscVerbKonjugation
                 Next
             End If
             If Me.txtZeiten IsNot Nothing Then
-                For Each tb As clstxtZeiten In Me.txtZeiten
-                    tb.chkUnregelmäßig.Enabled = Not value
-                    For Each txtP As TextBox In tb.txtPersonen
+                For Each txtZeit As clstxtZeiten In Me.txtZeiten
+                    txtZeit.chkUnregelmäßig.Enabled = Not value
+                    For Each txtP As TextBox In txtZeit.txtPersonen
                         txtP.ReadOnly = value
                     Next
                 Next
