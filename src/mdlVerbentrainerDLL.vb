@@ -13,17 +13,17 @@ Public Module mdlVerbentrainerDLL
     Public Sub VerbenDateinUpdaten(ByVal Speicherungspfad As String)
         Dim Datum As New Date(0), Verbdatei As Hauptverben.clsVerbenDatei
         If IO.Directory.Exists(VerbenPfad) Then
-            For Each Verben As String In IO.Directory.GetFiles(VerbenPfad, "*.uvd")
-                If IO.File.Exists(Speicherungspfad & IO.Path.GetFileName(Verben)) Then
+            For Each Quelldatei As String In IO.Directory.GetFiles(VerbenPfad, "*.uvd")
+                If IO.File.Exists(Speicherungspfad & IO.Path.GetFileName(Quelldatei)) Then
                     Verbdatei = New Hauptverben.clsVerbenDatei(Speicherungspfad)
-                    Verbdatei.Öffnen(IO.Path.GetFileNameWithoutExtension(Verben))
-                    If Verbdatei.NeueDateiHinzufügen(IO.Path.Combine(VerbenPfad, IO.Path.GetFileName(Verben))) Then
+                    Verbdatei.Öffnen(IO.Path.GetFileNameWithoutExtension(Quelldatei))
+                    If Verbdatei.NeueDateiHinzufügen(IO.Path.Combine(VerbenPfad, IO.Path.GetFileName(Quelldatei))) Then
                         ' Only a successful merge counts toward the stored date.
-                        Datum = New Date(Math.Max(IO.File.GetLastWriteTime(Verben).Ticks, Datum.Ticks))
+                        Datum = New Date(Math.Max(IO.File.GetLastWriteTime(Quelldatei).Ticks, Datum.Ticks))
                     End If
                 Else
-                    IO.File.Copy(Verben, Speicherungspfad & IO.Path.GetFileName(Verben))
-                    With IO.File.GetLastWriteTime(Verben)
+                    IO.File.Copy(Quelldatei, Speicherungspfad & IO.Path.GetFileName(Quelldatei))
+                    With IO.File.GetLastWriteTime(Quelldatei)
                         Datum = New Date(Math.Max(.Ticks, Datum.Ticks))
                     End With
                 End If
@@ -39,22 +39,22 @@ Public Module mdlVerbentrainerDLL
     ''' Trims, then collapses each run of spaces to one; tabs stay. Example: "  a   b " gives "a b".
     ''' </summary>
     Public Function NurEinLeer(ByVal Text As String) As String
-        Dim Anz As Integer
+        Dim Position As Integer
         Text = Text.Trim
-        Anz = Text.IndexOf(" "c)
-        Do Until Anz = -1
+        Position = Text.IndexOf(" "c)
+        Do Until Position = -1
             Dim Leerzeichen As Integer = 1
-            For i As Integer = Anz + 1 To Text.Length
+            For i As Integer = Position + 1 To Text.Length
                 If Text.Substring(i, 1) <> " " Then Exit For
                 Leerzeichen += 1
             Next
-            If Anz + Leerzeichen + 1 > Text.Length Then
-                Text = Text.Substring(0, Anz + 1)
+            If Position + Leerzeichen + 1 > Text.Length Then
+                Text = Text.Substring(0, Position + 1)
             Else
-                Text = Text.Substring(0, Anz + 1) & Text.Substring(Anz + Leerzeichen)
+                Text = Text.Substring(0, Position + 1) & Text.Substring(Position + Leerzeichen)
             End If
 
-            Anz = Text.IndexOf(" "c, Anz + 1)
+            Position = Text.IndexOf(" "c, Position + 1)
         Loop
         Return Text
     End Function
